@@ -90,10 +90,6 @@ Partial Class EMR_EMRIPDynamicPageGeneration
             If Me.ViewState("OPIP") = "I" Then Me.ViewState("OPIP") = "IP"
             If Me.ViewState("OPIP") = "O" Then Me.ViewState("OPIP") = "OP"
 
-            If Not ValidatePageLoad() Then
-                btSave.Disabled = True
-                BtnNew.Disabled = True
-            End If
             InitializePage()
             FillPreviousListRepeater()
             FillPriorPageDataListRepeater()
@@ -121,8 +117,13 @@ Partial Class EMR_EMRIPDynamicPageGeneration
             hdnLogPageCall.Value = False
             ShowHideAutoFillTemplateButton()
         End If
-        CreatePageFor(Request("PageType").Trim(), True)
+        CreatePageFor((Request("PageType") & "").Trim(), True)
         EditDelRights()
+        ' Checked after the rights and the form, which enable Save and New, so that a bad URL keeps them disabled.
+        If Not IsPostBack AndAlso Not ValidatePageLoad() Then
+            btSave.Disabled = True
+            BtnNew.Disabled = True
+        End If
         Dim ipDishBll As New IPDischargeBLL
         Dim chkDisch As String
         chkDisch = ipDishBll.CheckDischarge(Request("IpNo"))

@@ -1261,7 +1261,7 @@ Namespace ASP
             Dim ctrl As New HtmlGenericControl("div")
             divViewVisitDates = ctrl
             ctrl.ID = "divViewVisitDates"
-            CType(ctrl, IAttributeAccessor).SetAttribute("style", "box-sizing: border-box; width: 30%; height: 95%;" & vbCrLf & "            float: left; background-color: rgb(255, 255, 255); z-index: 1000; color: black;" & vbCrLf & "            padding: 5px; max-height: 90vh; height: 86vh; border: 1px solid #dedede; overflow-y: auto;")
+            CType(ctrl, IAttributeAccessor).SetAttribute("style", "box-sizing: border-box; width: 30%;" & vbCrLf & "            float: left; background-color: rgb(255, 255, 255); z-index: 1000; color: black;" & vbCrLf & "            padding: 5px; max-height: 90vh; height: 86vh; border: 1px solid #dedede; overflow-y: auto;")
             Dim parser As IParserAccessor = ctrl
             parser.AddParsedSubObject(New LiteralControl(vbCrLf & "    "))
             Return ctrl
