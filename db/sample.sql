@@ -1,5 +1,5 @@
 -- Sample data for the README: one hospital whose image store is on this machine, two users (U01 with
--- Add and Edit rights, U02 without), a doctor, patients with OP visits and IP admissions (P002's is
+-- Add and Edit rights, U02 without), two doctors, patients with OP visits and IP admissions (P002's is
 -- discharged), today's intake/output, and three forms that together use every control type.
 
 INSERT INTO hospital_settings VALUES ('H01', 'ftp://127.0.0.1:2121', 'emr', 'emr', 'http://127.0.0.1:8080/images');
@@ -7,8 +7,8 @@ INSERT INTO hospital_settings VALUES ('H01', 'ftp://127.0.0.1:2121', 'emr', 'emr
 INSERT INTO users VALUES ('U01', 'Anita Rao', 'H01'), ('U02', 'Ravi Nair', 'H01');
 INSERT INTO user_rights SELECT 'U01', f, 'H01', true, true FROM unnest(ARRAY['GENCONSULT', 'IPADMIT', 'IPNOTE']) AS f;
 
-INSERT INTO doctors VALUES ('D01', 'Meera Iyer', 'H01');
-INSERT INTO doctor_settings VALUES ('D01', false);
+INSERT INTO doctors VALUES ('D01', 'Meera Iyer', 'H01'), ('D02', 'Arun Das', 'H01');
+INSERT INTO doctor_settings VALUES ('D01', false), ('D02', true);  -- D02's new visits start from the last visit's entry
 
 INSERT INTO patients VALUES
     ('P001', 'John Mathew', 'M', '1980-04-12', 'Kochi'),
@@ -18,6 +18,7 @@ INSERT INTO patients VALUES
 -- V001 is the README's visit; V002 is closed; V101-V109 are further open visits of P001.
 INSERT INTO op_visits VALUES ('V001', 'P001', 'D01', current_date, 'C', 'Y', 'N'), ('V002', 'P001', 'D01', current_date - 30, 'X', 'N', 'Y');
 INSERT INTO op_visits SELECT 'V' || n, 'P001', 'D01', current_date, 'C', 'Y', 'N' FROM generate_series(101, 109) AS n;
+INSERT INTO op_visits VALUES ('V201', 'P003', 'D02', current_date - 7, 'C', 'N', 'N'), ('V202', 'P003', 'D02', current_date, 'P', 'N', 'N');
 
 INSERT INTO ip_admissions VALUES
     ('IP001', 'P001', 'D01', current_date - 2, 'Ward 3'),

@@ -69,6 +69,11 @@ Public Class Browser
         Return Regex.Match(Html, "<\w+[^>]*\sid=""" & Regex.Escape(id) & """[^>]*>", RegexOptions.IgnoreCase).Value
     End Function
 
+    ''' <summary>The opening tags of a repeater's item buttons, in order.</summary>
+    Public Function RepeaterButtons(repeater As String) As List(Of String)
+        Return Regex.Matches(Html, "<input\b[^>]*name=""" & repeater & "\$ctl\d+\$ExtrBtnEdit""[^>]*>").Cast(Of Match)().Select(Function(m) m.Value).ToList()
+    End Function
+
     Public Function IsDisabled(id As String) As Boolean
         Return Attr(Tag(id), "disabled") IsNot Nothing
     End Function
@@ -101,3 +106,15 @@ Public Class Browser
         Return fields
     End Function
 End Class
+
+''' <summary>Reads the test database directly, for what the page does not show.</summary>
+Public Module Database
+    Public Function Scalar(sql As String) As String
+        Dim psi As New Diagnostics.ProcessStartInfo("psql", "-h 127.0.0.1 -p 5433 -U emr -d emr -tAc """ & sql & """") With {.RedirectStandardOutput = True, .UseShellExecute = False}
+        Using p = Diagnostics.Process.Start(psi)
+            Dim output = p.StandardOutput.ReadToEnd().Trim()
+            p.WaitForExit()
+            Return output
+        End Using
+    End Function
+End Module

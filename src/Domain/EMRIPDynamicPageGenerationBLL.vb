@@ -8,12 +8,13 @@ Namespace Cylaza.Mediware.CAS.Domain
 
         Private Const EntryColumns As String = "e.opn_key, e.icn_slno, doc.do_name AS doc_name, to_char(e.icd_entdate, 'DD/MM/YYYY HH12:MI:SS AM') AS icd_entdate, e.do_code, e.edn_type"
 
-        ' The saved entries of the dto's patient, form type and action, within its OP visit or IP
-        ' admission where it names one; @p0 .. @p4 are filled by ContextValues.
+        ' The saved entries of the dto's patient, form type and action, within the OP visit or IP
+        ' admission it names (an OP dto's admission and an IP dto's visit aside); @p0 .. @p4 are
+        ' filled by ContextValues.
         Private Const EntryContext As String = " e.pt_no = @p0 AND e.edn_type = @p1 AND e.form_action = @p2 AND (@p3 = '' OR e.vsc_slno = @p3) AND (@p4 = '' OR e.ip_no = @p4)"
 
         Private Function ContextValues(ByVal oDto As EMRIPDynamicPageGenerationDto, ParamArray more() As Object) As Object()
-            Return New Object() {oDto.PtNo, oDto.EdnType, oDto.FormAction, If(oDto.OPIP = "OP", oDto.VisitSlNo & "", ""), If(oDto.OPIP = "IP", oDto.IpNo & "", "")}.Concat(more).ToArray()
+            Return New Object() {oDto.PtNo, oDto.EdnType, oDto.FormAction, If(oDto.OPIP <> "IP", oDto.VisitSlNo & "", ""), If(oDto.OPIP <> "OP", oDto.IpNo & "", "")}.Concat(more).ToArray()
         End Function
 
         ''' <summary>The form definition in tree order: each node before its children, siblings by EDN_ORDER;
