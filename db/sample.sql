@@ -24,7 +24,9 @@ INSERT INTO ip_admissions VALUES
     ('IP001', 'P001', 'D01', current_date - 2, 'Ward 3'),
     ('IP002', 'P002', 'D01', current_date - 9, 'Ward 1'),
     ('IP003', 'P003', 'D01', current_date - 1, 'Ward 2'),
-    ('IP004', 'P003', 'D01', current_date - 1, 'Ward 2');
+    ('IP004', 'P003', 'D01', current_date - 1, 'Ward 2'),
+    ('IP005', 'P003', 'D01', current_date - 1, 'Ward 2'),
+    ('IP006', 'P003', 'D01', current_date - 1, 'Ward 2');
 INSERT INTO ip_discharges VALUES ('IP002', current_date - 1);
 
 INSERT INTO intake_output (ip_no, io_time, io_type, io_qty) VALUES
