@@ -27,7 +27,7 @@ psql -q -h 127.0.0.1 -p 5433 -U postgres -c "CREATE USER emr PASSWORD 'emr'" -c 
 for f in db/schema.sql db/sample.sql; do psql -q -v ON_ERROR_STOP=1 -h 127.0.0.1 -p 5433 -U emr -d emr -f "$f"; done
 
 setsid /usr/bin/python3 -m pyftpdlib -i 127.0.0.1 -p 2121 -w -d "$RUN/images" -u emr -P emr </dev/null >"$RUN/ftp.log" 2>&1 & echo $! >"$RUN/ftp.pid"
-(cd "$RUN/site" && setsid fastcgi-mono-server4 /applications=/:"$RUN/site" /socket=tcp:127.0.0.1:9000 </dev/null >"$RUN/fastcgi.log" 2>&1 & echo $! >"$RUN/fastcgi.pid")
+(cd "$RUN/site"; setsid fastcgi-mono-server4 /applications=/:"$RUN/site" /socket=tcp:127.0.0.1:9000 </dev/null >"$RUN/fastcgi.log" 2>&1 & echo $! >"$RUN/fastcgi.pid")
 sed "s|RUN/|$RUN/|g" host/nginx.conf >"$RUN/nginx.conf" && nginx -c "$RUN/nginx.conf"
 
 for i in $(seq 60); do curl -s -o /dev/null http://127.0.0.1:8080/Login.aspx && break; sleep 1; done
