@@ -30,7 +30,7 @@ setsid /usr/bin/python3 -m pyftpdlib -i 127.0.0.1 -p 2121 -w -d "$RUN/images" -u
 (cd "$RUN/site"; setsid fastcgi-mono-server4 /applications=/:"$RUN/site" /socket=tcp:127.0.0.1:9000 </dev/null >"$RUN/fastcgi.log" 2>&1 & echo $! >"$RUN/fastcgi.pid")
 sed "s|RUN/|$RUN/|g" host/nginx.conf >"$RUN/nginx.conf" && nginx -c "$RUN/nginx.conf"
 
-for i in $(seq 60); do curl -s -o /dev/null http://127.0.0.1:8080/Login.aspx && break; sleep 1; done
+for i in $(seq 60); do curl -sf -o /dev/null http://127.0.0.1:8080/Login.aspx && break; sleep 1; done
 TODAY=$(date +%d/%m/%Y)
 echo "Site: http://127.0.0.1:8080 (sign-in stand-in: /Login.aspx?UserCode=U01)"
 echo "OP: http://127.0.0.1:8080/EMR/EMRIPDynamicPageGeneration.aspx?PageType=GENCONSULT&Pt_No=P001&VisitNo=V001&DoCode=D01&VisitDate=$TODAY&Title=General%20Consultation"
