@@ -4,7 +4,7 @@
 
 INSERT INTO hospital_settings VALUES ('H01', 'ftp://127.0.0.1:2121', 'emr', 'emr', 'http://127.0.0.1:8080/images');
 
-INSERT INTO users VALUES ('U01', 'Anita Rao', 'H01'), ('U02', 'Ravi Nair', 'H01');
+INSERT INTO users VALUES ('U01', 'Anita Rao', 'H01'), ('U02', 'Ravi D''Souza', 'H01');
 INSERT INTO user_rights SELECT 'U01', f, 'H01', true, true FROM unnest(ARRAY['GENCONSULT', 'IPADMIT', 'IPNOTE']) AS f;
 
 INSERT INTO doctors VALUES ('D01', 'Meera Iyer', 'H01'), ('D02', 'Arun Das', 'H01');
@@ -54,9 +54,10 @@ INSERT INTO emr_dynamic_nodes (edn_slno, edn_type, edc_desc, edn_order, edn_pare
     (14, 'GENCONSULT', 'Body Chart', 7, 7, NULL),
     (15, 'GENCONSULT', 'Marked Chart', 8, 7, NULL),
     (16, 'GENCONSULT', 'Sketch', 9, 7, NULL),
+    (32, 'GENCONSULT', 'Impression', 10, 7, 31),
     (17, 'GENCONSULT', 'Past History', 3, NULL, NULL),
     (18, 'GENCONSULT', 'Details', 1, 17, NULL),
-    (19, 'GENCONSULT', 'Diabetic', 2, 17, NULL),
+    (19, 'GENCONSULT', 'Diabetic', 2, 17, 31),
     (20, 'GENCONSULT', 'Smoker', 3, 17, NULL),
     (21, 'GENCONSULT', 'Vegetarian', 4, 17, NULL),
     (22, 'GENCONSULT', 'Non Vegetarian', 5, 17, NULL),
@@ -115,6 +116,7 @@ INSERT INTO emr_dynamic_controls (edn_slno, edc_controltype, edc_controldata, ed
     (29, 'PAGE', 'about:blank', NULL, NULL, 'N', NULL),
     (30, 'NEWDIV', '<EX>', NULL, NULL, 'N', NULL),
     (31, 'TEXTAREA', NULL, NULL, NULL, 'N', NULL),
+    (32, 'DBLTEXTAREA', '', NULL, NULL, 'N', NULL),
     (40, NULL, 'Admission', NULL, NULL, 'N', 'IPADMIT'),
     (41, 'NEWDIV', '<EX>', NULL, NULL, 'N', NULL),
     (42, 'TEXTAREA', NULL, NULL, NULL, 'N', NULL),

@@ -70,12 +70,12 @@ Partial Class EMR_EMRIPDynamicPageGeneration
                             ctrColtxt = PlsHldrDynamicContent.FindControl(row("EDN_SLNO").ToString)
                             ctrColtxt1 = PlsHldrDynamicContent.FindControl("TextAreaFor_" & row("EDN_SLNO").ToString)
                             If Not IsDBNull(row("EDC_CONTROLDATA")) Then
-                                ' The stored value must hold two parts split by ">". Without the
-                                ' ">", index 1 throws and the whole fill stops in the catch.
-                                strControlData1 = row("EDC_CONTROLDATA").ToString.Split(">")(0)
-                                strControlData2 = row("EDC_CONTROLDATA").ToString.Split(">")(1)
-                                If (ctrColtxt.value.ToString & ">" & ctrColtxt1.value.ToString).ToString.Replace(" ", "").Trim.Replace(vbLf, " ") <> row("EDC_CONTROLDATA").ToString.Replace(" ", "").Trim.Replace(vbLf, " ") Then
-                                    strText = row("EDC_DESC").ToString.Replace(" ", "").Trim.Replace(vbLf, " ") & ":"
+                                ' The stored value holds the two parts split by ">". Without the
+                                ' ">", the second part is empty.
+                                strControlData1 = (row("EDC_CONTROLDATA").ToString & ">").Split(">")(0)
+                                strControlData2 = (row("EDC_CONTROLDATA").ToString & ">").Split(">")(1)
+                                If (ctrColtxt.value.ToString & ">" & ctrColtxt1.value.ToString).ToString.Replace(" ", "").Trim.Replace(vbLf, " ") <> (strControlData1 & ">" & strControlData2).Replace(" ", "").Trim.Replace(vbLf, " ") Then
+                                    strText = row("EDC_DESC") & ":"
                                     ' Only the half that differs from its stored part is added.
                                     ' With stored "A>B" and entered "A" and "C", the line is
                                     ' "Desc: C".
@@ -112,8 +112,8 @@ Partial Class EMR_EMRIPDynamicPageGeneration
                             End If
                             ' "<T>" and "<F>" are the stored checked and unchecked states.
                             ' Unchecked gives no line when the stored value is "<F>" or null. It
-                            ' gives "False" when the stored value is "<T>". Checked always gives
-                            ' "True".
+                            ' gives "Desc:False" when the stored value is "<T>". Checked always
+                            ' gives "Desc:True".
                             If Not IsDBNull(row("EDC_CONTROLDATA")) Then
                                 If row("EDC_CONTROLDATA") = "<T>" And strText = "True" Then
                                     strText = "True"
@@ -125,6 +125,9 @@ Partial Class EMR_EMRIPDynamicPageGeneration
                                 If strText = "False" Then
                                     strText = ""
                                 End If
+                            End If
+                            If Not String.IsNullOrEmpty(strText) Then
+                                strText = row("EDC_DESC") & ":" & strText
                             End If
 
                         Case "NORMALCHECKBOX"
@@ -241,9 +244,10 @@ Partial Class EMR_EMRIPDynamicPageGeneration
                                 strText = "False"
                             End If
                             If Not IsDBNull(row("EDC_CONTROLDATA")) Then
-                                If row("EDC_CONTROLDATA") = "<T>" And strText = "True" Then
+                                ' The stored value is the state, "Y" or "N", then "|" and the default text.
+                                If row("EDC_CONTROLDATA").ToString.Split("|")(0) = "Y" And strText = "True" Then
                                     strText = "True"
-                                ElseIf row("EDC_CONTROLDATA") = "<F>" And strText = "False" Then
+                                ElseIf row("EDC_CONTROLDATA").ToString.Split("|")(0) = "N" And strText = "False" Then
                                     strText = ""
                                 End If
                             Else
@@ -255,10 +259,10 @@ Partial Class EMR_EMRIPDynamicPageGeneration
                             If Not String.IsNullOrEmpty(strText) Then
                                 strText = row("EDC_DESC") & ":" & strText
                             End If
-                            ' Only the part of the stored value before "|" is the default text.
+                            ' Only the part of the stored value after "|" is the default text.
                             ' Changed text is added after any checkbox result, as in "Desc:True
                             ' 120".
-                            If Not String.IsNullOrEmpty(ctrColtxt.value) And ctrColtxt.Value.ToString.Replace(" ", "").Trim.Replace(vbLf, " ") <> row("EDC_CONTROLDATA").ToString.Split("|")(0).Replace(" ", "").Trim.Replace(vbLf, " ") Then
+                            If Not String.IsNullOrEmpty(ctrColtxt.value) And ctrColtxt.Value.ToString.Replace(" ", "").Trim.Replace(vbLf, " ") <> row("EDC_CONTROLDATA").ToString.Split("|").Last().Replace(" ", "").Trim.Replace(vbLf, " ") Then
                                 If String.IsNullOrEmpty(strText) Then
                                     strText = row("EDC_DESC") & ":"
                                 End If

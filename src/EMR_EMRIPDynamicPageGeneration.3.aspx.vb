@@ -168,7 +168,7 @@ Partial Class EMR_EMRIPDynamicPageGeneration
                 PlsHldrDynamicContent.Controls.Clear()
                 CreatePageFor(Request("PageType"), False)
 
-                _genFun.RunScript(Me, "ShowSuccess();$('#btnOP').click();", False)
+                _genFun.RunScript(Me, "ShowSuccess();", False)
 
                 If Me.ViewState("OPIP") = "OP" Then
                     _genFun.RunScript(Me, "$('#btnOP').click();", False)

@@ -278,7 +278,7 @@ Partial Class EMR_EMRIPDynamicPageGeneration
                             liLabelControl.Attributes.Add("maxlength", "500")
                             liControl.Attributes.Add("style", "width:95%")
                             liLabelControl.Attributes.Add("style", "width:95%")
-                            DblTextAreaSplit = dtTree.Rows(ivCount)("EDC_CONTROLDATA").ToString().Split(">")
+                            DblTextAreaSplit = (dtTree.Rows(ivCount)("EDC_CONTROLDATA").ToString() & ">").Split(">")
                             liControl.Value = DblTextAreaSplit(0).ToString()
                             liLabelControl.Value = DblTextAreaSplit(1).ToString()
 

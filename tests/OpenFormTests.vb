@@ -12,6 +12,7 @@ Public Class OpenFormTests
         Next
         Assert.Equal("NAD", b.Value("10"))
         Assert.Equal("Medication", b.Value("25"))
+        Assert.Equal("", b.Value("TextAreaFor_32"))
         Assert.Equal("1", b.Value("TextBoxFor_26"))
         Assert.Equal("21", b.Value("grpDiet"))
         Assert.Contains("<b>John Mathew</b>", b.Html)
@@ -50,6 +51,7 @@ Public Class OpenFormTests
     Public Sub UserWithoutRightsGetsSaveAndNewDisabled()
         Dim b As New Browser("U02")
         b.Fetch(Browser.OpUrl("V108"))
+        Assert.Contains("'&UserName=' + 'Ravi D\u0027Souza' + '", b.Html)
         Assert.True(b.IsDisabled("btSave"))
         Assert.True(b.IsDisabled("BtnNew"))
     End Sub

@@ -44,9 +44,9 @@ Public Class PriorAndPageMethodTests
     Public Sub FillUpWritesOneLinePerChangedFieldAndTheSameTextTwice()
         Dim b As New Browser()
         b.Fetch(Browser.OpUrl("V107"))
-        Dim typed = New Dictionary(Of String, String) From {{"8", "72"}, {"9", "Mild"}, {"11", "on"}}
+        Dim typed = New Dictionary(Of String, String) From {{"8", "72"}, {"9", "Mild"}, {"11", "on"}, {"19", "on"}}
         b.PostBack("btnFillTemplate", typed)
-        Dim expected = String.Join(Environment.NewLine, "Examination, Pulse:72", "Examination, Severity:Mild", "Examination, Oedema:True", "")
+        Dim expected = String.Join(Environment.NewLine, "Examination, Pulse:72", "Examination, Severity:Mild", "Examination, Oedema:True", "Past History, Diabetic:True", "")
         Assert.Equal(expected, b.Value("31"))
         b.PostBack("btnFillTemplate")
         Assert.Equal(expected, b.Value("31"))
@@ -65,13 +65,16 @@ Public Class PriorAndPageMethodTests
     <Fact>
     Public Sub LoadDyndataAnswersThePrintHtmlOfTheEntry()
         Dim b As New Browser()
-        SaveAdmissionNotes(b, "IP006", "Breathlessness")
-        Dim icnSlno = b.Value("hdnIcnSlno")
+        SaveAdmissionNotes(b, "IP006", "Breathlessness", "Wheezing")
+        ' The serial number is the one the page's script reads from the clicked (older) entry in the list.
+        Dim serialAttribute = Text.RegularExpressions.Regex.Match(b.Html, "paramData\.IcnSlno = \$\(this\)\.attr\(""([^""]+)""\)").Groups(1).Value
+        Dim icnSlno = Browser.Attr(b.RepeaterButtons("rptrShowPrevListEntry")(1), serialAttribute)
         Dim answer = Text.RegularExpressions.Regex.Unescape(b.PageMethod("LoadDyndata", "{""paramData"":{""EdnType"":""IPADMIT"",""IpNo"":""IP006"",""OPIP"":""IP"",""VisitSlNo"":"""",""DoctorCode"":""D01"",""PtNo"":""P003"",""IcnSlno"":""" & icnSlno & """,""DFC_SLNO"":""" & icnSlno & """,""OpnKey"":""" & b.Value("hdnOpnKey") & """,""FormAction"":""Admission""}}"))
         Assert.Contains("id='divDynamicPages'", answer)
         Assert.Contains("<div class='DivHeader'>History</div>", answer)
         Assert.Contains("<span class='PrintDesc'>Presenting Illness</span> : <span class='PrintValue'>Breathlessness</span>", answer)
         Assert.Contains("<span class='PrintDesc'>Allergies</span> : <span class='PrintValue'>None</span>", answer)
+        Assert.DoesNotContain("Wheezing", answer)
     End Sub
 
 End Class
