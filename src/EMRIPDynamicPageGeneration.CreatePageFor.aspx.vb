@@ -16,27 +16,23 @@ Partial Class EMR_EMRIPDynamicPageGeneration
         Dim objDyntPgTO As New EMRIPDynamicPageGenerationDto
         Dim LableDiv As HtmlControls.HtmlGenericControl
         Dim HospitalSetDTO As HospitalSettingsDto
-        Dim liControl, liLabelControl As Object
+        Dim liControl, liAltControl As Object
         Dim isLoadLastVisitData As Boolean
         Dim dvRowDrawControl As HtmlControls.HtmlGenericControl
         Dim PtBll As PatientBLL
-        Dim IntIterator As Integer = 1
+        Dim CurrentLevel As Integer = 1
         Dim SettingsBll As SettingsBLL
         Dim strScript, strCustomStyle As String
-        Dim VertDrawArr As Stack = New Stack()
+        Dim DivStack As Stack = New Stack()
 
         EmrIPDynPgGenBll = New EMRIPDynamicPageGenerationBLL
         LableDiv = New HtmlControls.HtmlGenericControl("div")
-        dsDocData = New DataTable
         isLoadLastVisitData = True
-        dsTempTable = New DataTable
         strCustomStyle = ""
         strScript = ""
         PtBll = New PatientBLL
         dtPt = New DataTable
         SettingsBll = New SettingsBLL
-        DoctorSettings = New DoctorSettingsDto
-        HospitalSetDTO = New HospitalSettingsDto
 
         dtTree = EmrIPDynPgGenBll.GenerateTreeForType(_PgType, "")
 
@@ -176,12 +172,11 @@ Partial Class EMR_EMRIPDynamicPageGeneration
         Dim coExList() As String
         Dim strDefaultEdt As String
         Dim StrStyleSplit() As String
-        Dim ValidateBeforeSave As String
         Dim strChkDataSplit() As String
         Dim strSpeControl As String
         Dim strDateFormat As String
         Dim strOptionSplit() As String
-        Dim strRadioButtonListSelVal As String
+        Dim strChkTextBoxSavedVal As String
         Dim strChkTextBoxFirstval As String
         Dim strChkTextBoxLastval As String
         Dim strChkDataFirstval As String
@@ -189,7 +184,6 @@ Partial Class EMR_EMRIPDynamicPageGeneration
         Dim strParentEntrySLNO As String
         Dim ShowDivBorder As Boolean
         Dim strColAppend As String
-        Dim ValidateNewDiv As String
         Dim dtRadionButtonList As DataTable
         Dim drRadioButtonLstRow As DataRow
         Dim dtCheckBoxList As DataTable
@@ -201,18 +195,18 @@ Partial Class EMR_EMRIPDynamicPageGeneration
         Dim strImageDrawEditer As String
         Dim dtPriorformControls As DataTable
         Dim drControl As DataRow
-        Dim strPrFormVisitDate As String
-        Dim strPrFormPtNo As String
+        Dim strPrFormAdmitDate As String
+        Dim strPrFormDoCode As String
         Dim dtPriorFormData As DataTable
-        Dim EmrConvObje As EMRIPDynamicPageGenerationDto
+        Dim PriorFormDto As EMRIPDynamicPageGenerationDto
         Dim IsPrIcnSLNo As Boolean
         Dim strPrFormIPNO As String
         Dim strPrFormOPIP As String
         Dim strPrFormOPNKEY As String
         Dim strPriorFormName As String
         Dim strPrFormEDNTYPE As String
-        Dim strPriorICNSLNO As String
-        Dim strPrFormOpipNo As String
+        Dim strPriorEdnSlno As String
+        Dim strPrFormPtNo As String
         Dim strPrFormVisitNO As String
         Dim dtPriorFormTemp As DataTable
         Dim strConverted As String
@@ -228,8 +222,8 @@ Partial Class EMR_EMRIPDynamicPageGeneration
             For ivCount = 0 To dtTree.Rows.Count - 1
                 If Not IsDBNull(dtTree.Rows(ivCount)("EDC_CONTROLTYPE")) Then
                     liControl = New Object
-                    liLabelControl = New Object
-                    StrColSplit = (dtTree.Rows(ivCount)("EDC_CONTROLSTYLE") & "").ToString().Split("|")
+                    liAltControl = New Object
+                    StrColSplit = (dtTree.Rows(ivCount)("EDC_CONTROLSTYLE") & "").Split("|")
                     strScript = strScript & dtTree.Rows(ivCount)("EDC_CONTROLSCRIPT") & "" & vbCrLf
 
                     CS = ""
@@ -263,24 +257,24 @@ Partial Class EMR_EMRIPDynamicPageGeneration
 
                         Case "DBLTEXTAREA"
 
-                            liLabelControl = New HtmlControls.HtmlTextArea
+                            liAltControl = New HtmlControls.HtmlTextArea
                             liControl = New HtmlControls.HtmlTextArea
                             liControl.id = dtTree.Rows(ivCount)("EDN_SLNO")
-                            liLabelControl.id = "TextAreaFor_" & dtTree.Rows(ivCount)("EDN_SLNO")
+                            liAltControl.id = "TextAreaFor_" & dtTree.Rows(ivCount)("EDN_SLNO")
                             liControl.Attributes.Add("class", "Dictionary EnableTemplate")
-                            liLabelControl.Attributes.Add("class", "Dictionary EnableTemplate")
+                            liAltControl.Attributes.Add("class", "Dictionary EnableTemplate")
 
                             liControl.Attributes.Add("data-TemplType", "EDNSLNO_" & liControl.ID)
-                            liLabelControl.Attributes.Add("data-TemplType", "EDNSLNO_" & liControl.ID & "_1")
+                            liAltControl.Attributes.Add("data-TemplType", "EDNSLNO_" & liControl.ID & "_1")
                             liControl.Attributes.Add("onkeyup", "textAreaAdjust(this)")
-                            liLabelControl.Attributes.Add("onkeyup", "textAreaAdjust(this)")
+                            liAltControl.Attributes.Add("onkeyup", "textAreaAdjust(this)")
                             liControl.Attributes.Add("maxlength", "500")
-                            liLabelControl.Attributes.Add("maxlength", "500")
+                            liAltControl.Attributes.Add("maxlength", "500")
                             liControl.Attributes.Add("style", "width:95%")
-                            liLabelControl.Attributes.Add("style", "width:95%")
+                            liAltControl.Attributes.Add("style", "width:95%")
                             DblTextAreaSplit = (dtTree.Rows(ivCount)("EDC_CONTROLDATA").ToString() & ">").Split(">")
-                            liControl.Value = DblTextAreaSplit(0).ToString()
-                            liLabelControl.Value = DblTextAreaSplit(1).ToString()
+                            liControl.Value = DblTextAreaSplit(0)
+                            liAltControl.Value = DblTextAreaSplit(1)
 
                             If Not IsDBNull(dtTree.Rows(ivCount)("EDN_PARENTSLNO")) Then
                                 liControl.Attributes.Add("data-parentid", dtTree.Rows(ivCount)("EDN_PARENTSLNO"))
@@ -291,20 +285,17 @@ Partial Class EMR_EMRIPDynamicPageGeneration
                             End If
 
                             If Not String.IsNullOrEmpty(GetSavedDataForControl(dtData, dtTree.Rows(ivCount)("EDN_SLNO"))) Then
-                                liLabelControl.Value = GetSavedDataForControl(dtData, dtTree.Rows(ivCount)("EDN_SLNO")).Split(">")(1)
+                                liAltControl.Value = GetSavedDataForControl(dtData, dtTree.Rows(ivCount)("EDN_SLNO")).Split(">")(1)
                             End If
 
                             If Not IsDBNull(dtTree.Rows(ivCount)("EDN_TEMPLATESLNO")) Then
                                 liControl.Attributes.Add("class", "ClsTemplate")
-                                liLabelControl.Attributes.Add("class", "ClsTemplate")
+                                liAltControl.Attributes.Add("class", "ClsTemplate")
                             End If
 
                         Case "JUMPCHECKBOX"
 
-                            Dim chkDis As HtmlInputCheckBox
                             Dim ColumnChk As Boolean
-                            chkDis = New HtmlInputCheckBox
-                            chkDis.Checked = True
                             liControl = New HtmlInputCheckBox
                             liControl.ID = dtTree.Rows(ivCount)("EDN_SLNO")
                             liControl.Attributes.Add("runat", "server")
@@ -325,8 +316,8 @@ Partial Class EMR_EMRIPDynamicPageGeneration
                             If Not IsDBNull(dtTree.Rows(ivCount)("EDN_PARENTSLNO")) Then
                                 liControl.Attributes.Add("data-parentid", dtTree.Rows(ivCount)("EDN_PARENTSLNO"))
                             End If
-                            LableDiv.Controls.Add(AddLabelForControl(dtTree.Rows(ivCount)("EDC_DESC"), liControl, dtTree.Rows(ivCount)("EDC_CONTROLTYPE"), liLabelControl))
-                            VertDrawArr.Push(LableDiv)
+                            LableDiv.Controls.Add(AddLabelForControl(dtTree.Rows(ivCount)("EDC_DESC"), liControl, dtTree.Rows(ivCount)("EDC_CONTROLTYPE"), liAltControl))
+                            DivStack.Push(LableDiv)
                             LableDiv = New HtmlControls.HtmlGenericControl("div")
                             strDefaultEdt = ""
                             Dim ParentEntrySLNO As String
@@ -345,9 +336,9 @@ Partial Class EMR_EMRIPDynamicPageGeneration
                                 LableDiv.Controls.Add(CreateNewDiv(dtTree.Rows(ivCount)("EDC_DESC"), dtTree.Rows(ivCount)("EDN_SLNO"), strDefaultEdt, True, ColumnChk))
                             End If
 
-                            StrStyleSplit = (dtTree.Rows(ivCount)("EDC_CONTROLSTYLE") & "").ToString().Split("?")
+                            StrStyleSplit = (dtTree.Rows(ivCount)("EDC_CONTROLSTYLE") & "").Split("?")
                             If (StrStyleSplit.Length > 1) Then
-                                StrColSplit = StrStyleSplit(0).ToString().Split("|")
+                                StrColSplit = StrStyleSplit(0).Split("|")
                                 For Each CS In StrColSplit
                                     If CS.Trim().Length > 0 Then
                                         If CS.Trim() = "/*Style For Subbox Division */" Then
@@ -361,7 +352,7 @@ Partial Class EMR_EMRIPDynamicPageGeneration
                                 Next
                             End If
                             If (StrStyleSplit.Length > 1) Then
-                                StrColSplit = StrStyleSplit(1).ToString().Split("|")
+                                StrColSplit = StrStyleSplit(1).Split("|")
                                 For Each CS In StrColSplit
                                     If CS.Trim().Length > 0 Then
                                         If CS.Trim().Length > 0 AndAlso CS.Trim().Substring(CS.Trim().Length - 1, 1) = "|" Then
@@ -372,11 +363,10 @@ Partial Class EMR_EMRIPDynamicPageGeneration
                                 Next
                             End If
 
-                            If IntIterator <= Convert.ToInt32(dtTree.Rows(ivCount)("Level")) And Not IsDBNull(dtTree.Rows(ivCount)("EDC_CONTROLTYPE")) Then
-                                IntIterator = Convert.ToInt32(dtTree.Rows(ivCount)("Level"))
+                            If CurrentLevel <= Convert.ToInt32(dtTree.Rows(ivCount)("Level")) And Not IsDBNull(dtTree.Rows(ivCount)("EDC_CONTROLTYPE")) Then
+                                CurrentLevel = Convert.ToInt32(dtTree.Rows(ivCount)("Level"))
                                 Continue For
                             End If
-                            ValidateBeforeSave = 1
 
                         Case "BUTTONCHECKBOX"
 
@@ -429,11 +419,8 @@ Partial Class EMR_EMRIPDynamicPageGeneration
 
                             Dim dtSelectOption As DataTable
                             Dim drSelectPTOption As DataRow
-                            Dim ddlSelect As DropDownList
                             Dim Column As String
 
-                            ddlSelect = New DropDownList
-                            ddlSelect.SelectedValue = ""
                             liControl = New DropDownList
                             liControl.id = dtTree.Rows(ivCount)("EDN_SLNO")
                             liControl.DataTextField = "text"
@@ -456,19 +443,19 @@ Partial Class EMR_EMRIPDynamicPageGeneration
 
                         Case "DROPDOWNFREETEXT"
 
-                            Dim ColumnsClass() As String
+                            Dim ControlDataParts() As String
                             Dim Column As String
 
-                            liLabelControl = New HtmlControls.HtmlTextArea
+                            liAltControl = New HtmlControls.HtmlTextArea
                             liControl = New DropDownList
                             liControl.id = dtTree.Rows(ivCount)("EDN_SLNO")
-                            liLabelControl.id = "TextAreaFor_" & dtTree.Rows(ivCount)("EDN_SLNO")
-                            liLabelControl.Attributes.Add("class", "Dictionary EnableTemplate")
-                            liLabelControl.Attributes.Add("data-TemplType", "EDNSLNO_" & liControl.ID)
-                            liLabelControl.Attributes.Add("onkeyup", "textAreaAdjust(this)")
-                            liLabelControl.Attributes.Add("maxlength", "1000")
-                            ColumnsClass = dtTree.Rows(ivCount)("EDC_CONTROLDATA").ToString().Split(">")
-                            liLabelControl.Value = ColumnsClass(0).ToString()
+                            liAltControl.id = "TextAreaFor_" & dtTree.Rows(ivCount)("EDN_SLNO")
+                            liAltControl.Attributes.Add("class", "Dictionary EnableTemplate")
+                            liAltControl.Attributes.Add("data-TemplType", "EDNSLNO_" & liControl.ID)
+                            liAltControl.Attributes.Add("onkeyup", "textAreaAdjust(this)")
+                            liAltControl.Attributes.Add("maxlength", "1000")
+                            ControlDataParts = dtTree.Rows(ivCount)("EDC_CONTROLDATA").ToString().Split(">")
+                            liAltControl.Value = ControlDataParts(0)
                             liControl.DataTextField = "text"
                             liControl.DataValueField = "value"
                             Dim dtValSort As DataTable
@@ -476,7 +463,7 @@ Partial Class EMR_EMRIPDynamicPageGeneration
                             dtValSort = New DataTable()
                             dtValSort.Columns.Add("text")
                             dtValSort.Columns.Add("value")
-                            For Each Column In ColumnsClass(1).ToString().Split("|")
+                            For Each Column In ControlDataParts(1).Split("|")
                                 DrValSort = dtValSort.NewRow()
                                 DrValSort("text") = Column
                                 DrValSort("value") = Column
@@ -494,29 +481,29 @@ Partial Class EMR_EMRIPDynamicPageGeneration
                             End If
 
                             If Not String.IsNullOrEmpty(GetSavedDataForControl(dtData, dtTree.Rows(ivCount)("EDN_SLNO"))) Then
-                                liLabelControl.Value = GetSavedDataForControl(dtData, dtTree.Rows(ivCount)("EDN_SLNO")).Split("|")(0)
+                                liAltControl.Value = GetSavedDataForControl(dtData, dtTree.Rows(ivCount)("EDN_SLNO")).Split("|")(0)
                             End If
 
                         Case "TEXTDROPDOWN"
 
                             Dim dtPtSelectOption As DataTable
-                            Dim ColumnsClass() As String
+                            Dim ControlDataParts() As String
                             Dim Column As String
 
-                            liLabelControl = New WebControls.TextBox
+                            liAltControl = New WebControls.TextBox
                             liControl = New DropDownList
 
-                            liLabelControl.Attributes.Add("maxlength", "1000")
+                            liAltControl.Attributes.Add("maxlength", "1000")
                             liControl.id = dtTree.Rows(ivCount)("EDN_SLNO")
-                            liLabelControl.id = "TextBoxFor_" & dtTree.Rows(ivCount)("EDN_SLNO")
-                            ColumnsClass = dtTree.Rows(ivCount)("EDC_CONTROLDATA").ToString().Split(">")
-                            liLabelControl.text = ColumnsClass(0).ToString()
+                            liAltControl.id = "TextBoxFor_" & dtTree.Rows(ivCount)("EDN_SLNO")
+                            ControlDataParts = dtTree.Rows(ivCount)("EDC_CONTROLDATA").ToString().Split(">")
+                            liAltControl.text = ControlDataParts(0)
                             liControl.DataTextField = "text"
                             liControl.DataValueField = "value"
                             dtPtSelectOption = New DataTable
                             dtPtSelectOption.Columns.Add("text")
                             dtPtSelectOption.Columns.Add("value")
-                            For Each Column In ColumnsClass(1).ToString().Split("|")
+                            For Each Column In ControlDataParts(1).Split("|")
                                 Dim drSelectPt = dtPtSelectOption.NewRow
                                 drSelectPt("text") = Column
                                 drSelectPt("value") = Column
@@ -533,7 +520,7 @@ Partial Class EMR_EMRIPDynamicPageGeneration
                             End If
 
                             If Not String.IsNullOrEmpty(GetSavedDataForControl(dtData, dtTree.Rows(ivCount)("EDN_SLNO"))) Then
-                                liLabelControl.text = GetSavedDataForControl(dtData, dtTree.Rows(ivCount)("EDN_SLNO")).Split("|")(0)
+                                liAltControl.text = GetSavedDataForControl(dtData, dtTree.Rows(ivCount)("EDN_SLNO")).Split("|")(0)
                             End If
 
                         Case "DATETEXTBOX"
@@ -653,19 +640,19 @@ Partial Class EMR_EMRIPDynamicPageGeneration
                             If Not IsDBNull(dtTree.Rows(ivCount)("EDN_PARENTSLNO")) Then
                                 liControl.Attributes.Add("data-parentid", dtTree.Rows(ivCount)("EDN_PARENTSLNO"))
                             End If
-                            strRadioButtonListSelVal = GetSavedDataForControl(dtData, dtTree.Rows(ivCount)("EDN_SLNO"))
-                            If Not String.IsNullOrEmpty(strRadioButtonListSelVal) Then
-                                If strRadioButtonListSelVal.IndexOf("|") > -1 Then
-                                    strChkTextBoxFirstval = strRadioButtonListSelVal.Split("|")(0)
-                                    strChkTextBoxLastval = strRadioButtonListSelVal.Split("|")(1)
+                            strChkTextBoxSavedVal = GetSavedDataForControl(dtData, dtTree.Rows(ivCount)("EDN_SLNO"))
+                            If Not String.IsNullOrEmpty(strChkTextBoxSavedVal) Then
+                                If strChkTextBoxSavedVal.IndexOf("|") > -1 Then
+                                    strChkTextBoxFirstval = strChkTextBoxSavedVal.Split("|")(0)
+                                    strChkTextBoxLastval = strChkTextBoxSavedVal.Split("|")(1)
                                     liControl.Attributes.Add("data-chk", strChkTextBoxFirstval)
                                     liControl.value = strChkTextBoxLastval
                                 Else
-                                    liControl.value = strRadioButtonListSelVal
+                                    liControl.value = strChkTextBoxSavedVal
                                     liControl.Attributes.Add("data-chk", "N")
                                 End If
                             End If
-                            If String.IsNullOrEmpty(strRadioButtonListSelVal) Then
+                            If String.IsNullOrEmpty(strChkTextBoxSavedVal) Then
                                 If Not IsDBNull(dtTree.Rows(ivCount)("EDC_CONTROLDATA")) Then
                                     liControl.value = dtTree.Rows(ivCount)("EDC_CONTROLDATA")
                                     If dtTree.Rows(ivCount)("EDC_CONTROLDATA").IndexOf("|") > -1 Then
@@ -684,7 +671,7 @@ Partial Class EMR_EMRIPDynamicPageGeneration
 
                         Case "NEWDIV"
 
-                            VertDrawArr.Push(LableDiv)
+                            DivStack.Push(LableDiv)
                             LableDiv = New HtmlControls.HtmlGenericControl()
                             strColAppend = ""
                             If ivCount + 1 >= dtTree.Rows.Count Then
@@ -717,11 +704,10 @@ Partial Class EMR_EMRIPDynamicPageGeneration
                                 End If
                             Next
 
-                            If IntIterator <= Convert.ToInt32(dtTree.Rows(ivCount)("Level")) And Not IsDBNull(dtTree.Rows(ivCount)("EDC_CONTROLTYPE")) Then
-                                IntIterator = Convert.ToInt32(dtTree.Rows(ivCount)("Level"))
+                            If CurrentLevel <= Convert.ToInt32(dtTree.Rows(ivCount)("Level")) And Not IsDBNull(dtTree.Rows(ivCount)("EDC_CONTROLTYPE")) Then
+                                CurrentLevel = Convert.ToInt32(dtTree.Rows(ivCount)("Level"))
                                 Continue For
                             End If
-                            ValidateNewDiv = 1
 
                         Case "RADIOBUTTONLIST"
 
@@ -792,9 +778,6 @@ Partial Class EMR_EMRIPDynamicPageGeneration
                             liControl = New HtmlControls.HtmlGenericControl("div")
                             liControl.id = dtTree.Rows(ivCount)("EDN_SLNO")
                             _PageUrl = dtTree.Rows(ivCount)("EDC_CONTROLDATA") & ""
-
-                            If _PageUrl.IndexOf("?") >= 0 Then
-                            End If
 
                             For iCount2 = 0 To Request.QueryString.Count - 1
                                 If _PageUrl.IndexOf("?") >= 0 Then
@@ -874,52 +857,52 @@ Partial Class EMR_EMRIPDynamicPageGeneration
                                     strPriorFormName = IIf(IsDBNull(drControl("EDC_CONTROLDATA")), "Other", drControl("EDC_CONTROLDATA"))
                                 End If
                                 strPrFormEDNTYPE = dtTree.Rows(0)("EDN_PARENTFORM").ToString()
-                                strPrFormPtNo = Request("DOCODE")
-                                strPrFormOpipNo = Request("PT_NO")
+                                strPrFormDoCode = Request("DOCODE")
+                                strPrFormPtNo = Request("PT_NO")
                                 strPrFormOPIP = IIf(IsDBNull(dtPriorformControls.Rows(0)("EMC_TYPE")), "OR", IIf(dtPriorformControls.Rows(0)("EMC_TYPE") = "I", "IP", IIf(dtPriorformControls.Rows(0)("EMC_TYPE") = "O", "OP", "OR")))
                                 strPrFormIPNO = Request("IPNO")
                                 strPrFormOPNKEY = Request("OPNKEY")
                                 strPrFormVisitNO = Request("VisitNo")
-                                strPrFormVisitDate = Request("AdmitDate")
+                                strPrFormAdmitDate = Request("AdmitDate")
                                 IsPrIcnSLNo = True
-                                EmrConvObje = New EMRIPDynamicPageGenerationDto()
-                                EmrConvObje.EdnType = strPrFormEDNTYPE
-                                EmrConvObje.DoctorCode = strPrFormPtNo
-                                EmrConvObje.PtNo = strPrFormOpipNo
-                                EmrConvObje.OpnKey = strPrFormOPNKEY
+                                PriorFormDto = New EMRIPDynamicPageGenerationDto()
+                                PriorFormDto.EdnType = strPrFormEDNTYPE
+                                PriorFormDto.DoctorCode = strPrFormDoCode
+                                PriorFormDto.PtNo = strPrFormPtNo
+                                PriorFormDto.OpnKey = strPrFormOPNKEY
                                 If hdnPriorIcnSlno.Value.Trim.Length > 0 Then
-                                    EmrConvObje.IcnSlno = hdnPriorIcnSlno.Value.Trim
-                                    EmrConvObje.DFC_SLNO = hdnPriorIcnSlno.Value.Trim
+                                    PriorFormDto.IcnSlno = hdnPriorIcnSlno.Value.Trim
+                                    PriorFormDto.DFC_SLNO = hdnPriorIcnSlno.Value.Trim
                                     IsPrIcnSLNo = False
                                 Else
-                                    EmrConvObje.IcnSlno = ""
-                                    EmrConvObje.DFC_SLNO = ""
+                                    PriorFormDto.IcnSlno = ""
+                                    PriorFormDto.DFC_SLNO = ""
                                 End If
                                 If hdnPriorOpnKey.Value.Trim.Length > 0 Then
-                                    EmrConvObje.OpnKey = hdnPriorOpnKey.Value.Trim
+                                    PriorFormDto.OpnKey = hdnPriorOpnKey.Value.Trim
                                     IsPrIcnSLNo = False
                                 End If
                                 If strPrFormOPIP = "IP" Then
-                                    EmrConvObje.IpNo = strPrFormIPNO
-                                    EmrConvObje.OPIP = "IP"
-                                    EmrConvObje.VisitSlNo = ""
+                                    PriorFormDto.IpNo = strPrFormIPNO
+                                    PriorFormDto.OPIP = "IP"
+                                    PriorFormDto.VisitSlNo = ""
                                 ElseIf strPrFormOPIP = "OP" Then
-                                    EmrConvObje.IpNo = ""
-                                    EmrConvObje.OPIP = "OP"
-                                    EmrConvObje.VisitSlNo = strPrFormVisitNO
+                                    PriorFormDto.IpNo = ""
+                                    PriorFormDto.OPIP = "OP"
+                                    PriorFormDto.VisitSlNo = strPrFormVisitNO
                                 Else
-                                    EmrConvObje.OPIP = "OR"
+                                    PriorFormDto.OPIP = "OR"
                                 End If
 
-                                EmrConvObje.FormAction = strPriorFormName
-                                EmrConvObje.AdmitDate = strPrFormVisitDate
-                                strPriorICNSLNO = IIf(IsDBNull(dtTree.Rows(ivCount)("EDC_CONTROLDATA")), "", dtTree.Rows(ivCount)("EDC_CONTROLDATA").ToString)
-                                If strPriorICNSLNO.Trim.Length > 0 Then
+                                PriorFormDto.FormAction = strPriorFormName
+                                PriorFormDto.AdmitDate = strPrFormAdmitDate
+                                strPriorEdnSlno = IIf(IsDBNull(dtTree.Rows(ivCount)("EDC_CONTROLDATA")), "", dtTree.Rows(ivCount)("EDC_CONTROLDATA").ToString)
+                                If strPriorEdnSlno.Trim.Length > 0 Then
                                     dtPriorFormTemp = dtPriorformControls.Copy()
                                     dtPriorFormTemp.Clear()
-                                    dtPriorFormData = GetPriorFormControlsAsDatatable(strPriorICNSLNO, dtPriorformControls, dtPriorFormTemp)
+                                    dtPriorFormData = GetPriorFormControlsAsDatatable(strPriorEdnSlno, dtPriorformControls, dtPriorFormTemp)
                                     If dtPriorFormData.Rows.Count > 0 Then
-                                        strConverted = EmrIPDynPgGenBll.LoadHTMLForDynamicPagePrint(EmrConvObje, dtPriorFormData, IsPrIcnSLNo, "")
+                                        strConverted = EmrIPDynPgGenBll.LoadHTMLForDynamicPagePrint(PriorFormDto, dtPriorFormData, IsPrIcnSLNo, "")
                                         strConverted = strConverted.Replace("DivHeader", "")
                                         liControl.InnerHtml = strConverted
                                     End If
@@ -939,47 +922,43 @@ Partial Class EMR_EMRIPDynamicPageGeneration
                             End If
                         Next
                     End If
-                    If (IntIterator = Convert.ToInt32(dtTree.Rows(ivCount)("Level"))) Then
-                        LableDiv.Controls.Add(AddLabelForControl(dtTree.Rows(ivCount)("EDC_DESC"), liControl, dtTree.Rows(ivCount)("EDC_CONTROLTYPE"), liLabelControl))
-                        IntIterator = Convert.ToInt32(dtTree.Rows(ivCount)("Level"))
-                    ElseIf IntIterator < Convert.ToInt32(dtTree.Rows(ivCount)("Level")) And IsDBNull(dtTree.Rows(ivCount - 1)("EDC_CONTROLTYPE")) Then
-                        LableDiv.Controls.Add(AddLabelForControl(dtTree.Rows(ivCount)("EDC_DESC"), liControl, dtTree.Rows(ivCount)("EDC_CONTROLTYPE"), liLabelControl))
-                        IntIterator = Convert.ToInt32(dtTree.Rows(ivCount)("Level"))
-                    ElseIf IntIterator < Convert.ToInt32(dtTree.Rows(ivCount)("Level")) And Not IsDBNull(dtTree.Rows(ivCount - 1)("EDC_CONTROLTYPE")) Then
+                    If (CurrentLevel = Convert.ToInt32(dtTree.Rows(ivCount)("Level"))) Then
+                        LableDiv.Controls.Add(AddLabelForControl(dtTree.Rows(ivCount)("EDC_DESC"), liControl, dtTree.Rows(ivCount)("EDC_CONTROLTYPE"), liAltControl))
+                        CurrentLevel = Convert.ToInt32(dtTree.Rows(ivCount)("Level"))
+                    ElseIf CurrentLevel < Convert.ToInt32(dtTree.Rows(ivCount)("Level")) And IsDBNull(dtTree.Rows(ivCount - 1)("EDC_CONTROLTYPE")) Then
+                        LableDiv.Controls.Add(AddLabelForControl(dtTree.Rows(ivCount)("EDC_DESC"), liControl, dtTree.Rows(ivCount)("EDC_CONTROLTYPE"), liAltControl))
+                        CurrentLevel = Convert.ToInt32(dtTree.Rows(ivCount)("Level"))
+                    ElseIf CurrentLevel < Convert.ToInt32(dtTree.Rows(ivCount)("Level")) And Not IsDBNull(dtTree.Rows(ivCount - 1)("EDC_CONTROLTYPE")) Then
                         strAppend = ""
                         If Not dtTree.Rows(ivCount - 1)("EDC_CONTROLTYPE").ToString().Trim() = "NEWDIV" And Not dtTree.Rows(ivCount - 1)("EDC_CONTROLTYPE").ToString.Trim() = "JUMPCHECKBOX" Then
                             'Creating one blank div for dividing the html
                             div = New HtmlControls.HtmlGenericControl("div")
                             div.Attributes.Add("class", "Clear")
                             LableDiv.Controls.Add(div)
-                            VertDrawArr.Push(LableDiv)
-                            LableDiv = New HtmlControls.HtmlGenericControl()
+                            DivStack.Push(LableDiv)
                             'Create New Div
                             LableDiv = CreateNewDiv(dtTree.Rows(ivCount - 1)("EDC_DESC"), dtTree.Rows(ivCount - 1)("EDN_SLNO"), strAppend, False, False)
                         End If
-                        LableDiv.Controls.Add(AddLabelForControl(dtTree.Rows(ivCount)("EDC_DESC"), liControl, dtTree.Rows(ivCount)("EDC_CONTROLTYPE"), liLabelControl))
-                        IntIterator = Convert.ToInt32(dtTree.Rows(ivCount)("Level"))
-                    ElseIf IntIterator > Convert.ToInt32(dtTree.Rows(ivCount)("Level")) And Not IsDBNull(dtTree.Rows(ivCount)("EDC_CONTROLTYPE")) Then
+                        LableDiv.Controls.Add(AddLabelForControl(dtTree.Rows(ivCount)("EDC_DESC"), liControl, dtTree.Rows(ivCount)("EDC_CONTROLTYPE"), liAltControl))
+                        CurrentLevel = Convert.ToInt32(dtTree.Rows(ivCount)("Level"))
+                    ElseIf CurrentLevel > Convert.ToInt32(dtTree.Rows(ivCount)("Level")) And Not IsDBNull(dtTree.Rows(ivCount)("EDC_CONTROLTYPE")) Then
                         If dtTree.Rows(ivCount)("EDC_CONTROLTYPE") <> "NEWDIV" And dtTree.Rows(ivCount)("EDC_CONTROLTYPE") <> "JUMPCHECKBOX" Then
-                            VertDrawArr.Push(LableDiv)
+                            DivStack.Push(LableDiv)
                         End If
 
-                        dvMain = New HtmlControls.HtmlGenericControl()
-                        dvSub = New HtmlControls.HtmlGenericControl()
-                        IntCount = VertDrawArr.Count
+                        IntCount = DivStack.Count
                         While IntCount > Convert.ToInt32(dtTree.Rows(ivCount)("Level"))
-                            dvSub = VertDrawArr.Pop()
-                            dvMain = VertDrawArr.Pop()
+                            dvSub = DivStack.Pop()
+                            dvMain = DivStack.Pop()
                             dvMain.Controls.Add(dvSub)
-                            VertDrawArr.Push(dvMain)
-                            IntCount = VertDrawArr.Count
+                            DivStack.Push(dvMain)
+                            IntCount = DivStack.Count
                         End While
                         If dtTree.Rows(ivCount)("EDC_CONTROLTYPE") <> "NEWDIV" And dtTree.Rows(ivCount)("EDC_CONTROLTYPE") <> "JUMPCHECKBOX" Then
-                            dvRowDrawControl = VertDrawArr.Pop()
-                            dvRowDrawControl.Controls.Add(AddLabelForControl(dtTree.Rows(ivCount)("EDC_DESC"), liControl, dtTree.Rows(ivCount)("EDC_CONTROLTYPE"), liLabelControl))
-                            LableDiv = New HtmlControls.HtmlGenericControl()
+                            dvRowDrawControl = DivStack.Pop()
+                            dvRowDrawControl.Controls.Add(AddLabelForControl(dtTree.Rows(ivCount)("EDC_DESC"), liControl, dtTree.Rows(ivCount)("EDC_CONTROLTYPE"), liAltControl))
                             LableDiv = dvRowDrawControl
-                            IntIterator = Convert.ToInt32(dtTree.Rows(ivCount)("Level"))
+                            CurrentLevel = Convert.ToInt32(dtTree.Rows(ivCount)("Level"))
                         End If
                     End If
 
@@ -1000,17 +979,15 @@ Partial Class EMR_EMRIPDynamicPageGeneration
 
                 End If
             Next
-            VertDrawArr.Push(LableDiv)
-            dvFinalMain = New HtmlControls.HtmlGenericControl()
-            dvFinalSub = New HtmlControls.HtmlGenericControl()
+            DivStack.Push(LableDiv)
 
-            While VertDrawArr.Count > 1
-                dvFinalSub = VertDrawArr.Pop()
-                dvFinalMain = VertDrawArr.Pop()
+            While DivStack.Count > 1
+                dvFinalSub = DivStack.Pop()
+                dvFinalMain = DivStack.Pop()
                 dvFinalMain.Controls.Add(dvFinalSub)
-                VertDrawArr.Push(dvFinalMain)
+                DivStack.Push(dvFinalMain)
             End While
-            PlsHldrDynamicContent.Controls.Add(VertDrawArr.Pop())
+            PlsHldrDynamicContent.Controls.Add(DivStack.Pop())
             If Request("Template") = "Y" Then
                 _genFun.RunScript(Me, "AdjustHeight();", True)
             End If
