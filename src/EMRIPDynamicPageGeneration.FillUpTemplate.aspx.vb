@@ -23,33 +23,30 @@ Partial Class EMR_EMRIPDynamicPageGeneration
         Try
             Dim objEMRIPDynamicPageGenerationBLL As New EMRIPDynamicPageGenerationBLL()
             Dim dtTemplate As New DataTable
-            Dim dtDistinctAreaHead As New DataTable
             Dim strText As String = ""
             dtTemplate = objEMRIPDynamicPageGenerationBLL.GenerateTreeForType(Request("PageType"), "")
-            Dim dtOneDimension As New DataTable
+            Dim dtTemplateRows As New DataTable
             ' CopyToDataTable throws when no row has a template number, so a page type with no
             ' template rows ends in the catch and no box is touched.
-            dtOneDimension = dtTemplate.Select(" EDN_TEMPLATESLNO is not null", "").CopyToDataTable()
+            dtTemplateRows = dtTemplate.Select(" EDN_TEMPLATESLNO is not null", "").CopyToDataTable()
 
             ' Distinct makes each summary box get cleared and filled only once, even though many
             ' field rows share a template number.
-            Dim objListTemplateSlno As List(Of Decimal) = (From row In dtOneDimension Select CDec(row("EDN_TEMPLATESLNO"))).Distinct().ToList()
+            Dim objListTemplateSlno As List(Of Decimal) = (From row In dtTemplateRows Select CDec(row("EDN_TEMPLATESLNO"))).Distinct().ToList()
 
 
             Dim objControl As Object
             Dim ctrColtxt As Object, ctrColtxt1 As Object
-            For Each rowA As Decimal In objListTemplateSlno
-                objControl = PlsHldrDynamicContent.FindControl(rowA)
+            For Each templateSlno As Decimal In objListTemplateSlno
+                objControl = PlsHldrDynamicContent.FindControl(templateSlno)
                 ' The box is emptied before any line is appended, so running this again replaces
                 ' the summary instead of repeating it.
                 objControl.Value = ""
-                Dim rows1() As DataRow = dtTemplate.Select(" EDN_TEMPLATESLNO=" & rowA, "")
-                For Each row As DataRow In rows1
+                Dim fieldRows() As DataRow = dtTemplate.Select(" EDN_TEMPLATESLNO=" & templateSlno, "")
+                For Each row As DataRow In fieldRows
                     ' strText must be reset for each row because some branches append to it rather
                     ' than assign it.
                     strText = ""
-                    ctrColtxt = New Object()
-                    ctrColtxt1 = New Object()
                     Select Case row("EDC_CONTROLTYPE")
                         Case "TEXTAREA"
                             ctrColtxt = PlsHldrDynamicContent.FindControl(row("EDN_SLNO").ToString)
@@ -74,7 +71,7 @@ Partial Class EMR_EMRIPDynamicPageGeneration
                                 ' ">", the second part is empty.
                                 strControlData1 = (row("EDC_CONTROLDATA").ToString & ">").Split(">")(0)
                                 strControlData2 = (row("EDC_CONTROLDATA").ToString & ">").Split(">")(1)
-                                If (ctrColtxt.value.ToString & ">" & ctrColtxt1.value.ToString).ToString.Replace(" ", "").Trim.Replace(vbLf, " ") <> (strControlData1 & ">" & strControlData2).Replace(" ", "").Trim.Replace(vbLf, " ") Then
+                                If (ctrColtxt.value.ToString & ">" & ctrColtxt1.value.ToString).Replace(" ", "").Trim.Replace(vbLf, " ") <> (strControlData1 & ">" & strControlData2).Replace(" ", "").Trim.Replace(vbLf, " ") Then
                                     strText = row("EDC_DESC") & ":"
                                     ' Only the half that differs from its stored part is added.
                                     ' With stored "A>B" and entered "A" and "C", the line is
@@ -300,7 +297,7 @@ Partial Class EMR_EMRIPDynamicPageGeneration
                         ' a single summary line, with AppendLine supplying the only break.
                         strText = strText.Trim.Replace(vbLf, " ")
                         strText = strText.Trim.Replace(vbCr, " ")
-                        objControl = PlsHldrDynamicContent.FindControl(rowA)
+                        objControl = PlsHldrDynamicContent.FindControl(templateSlno)
                         sb.Append(objControl.Value)
                         sb.AppendLine(strText)
                         objControl.Value = sb.ToString

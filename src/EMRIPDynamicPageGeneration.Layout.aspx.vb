@@ -229,18 +229,18 @@ Partial Class EMR_EMRIPDynamicPageGeneration
             DivControl.Attributes.Add("class", "RightDiv")
             Select Case _ControlType
                 Case "JUMPCHECKBOX"
-                    Dim div1 As New HtmlGenericControl("div")
-                    div1.Attributes.Add("class", "ck-button")
-                    Dim div3 As New HtmlGenericControl("Label")
-                    Dim div2 As New HtmlGenericControl("span")
-                    div2.InnerText = LblName
+                    Dim divButton As New HtmlGenericControl("div")
+                    divButton.Attributes.Add("class", "ck-button")
+                    Dim lblButton As New HtmlGenericControl("Label")
+                    Dim spanCaption As New HtmlGenericControl("span")
+                    spanCaption.InnerText = LblName
                     ' The input goes inside the label element, so clicking the caption text
                     ' toggles it.
-                    div3.Controls.Add(_htmlObj)
-                    div3.Controls.Add(div2)
-                    div1.Controls.Add(div3)
+                    lblButton.Controls.Add(_htmlObj)
+                    lblButton.Controls.Add(spanCaption)
+                    divButton.Controls.Add(lblButton)
                     DivLabel.Attributes.Add("class", "LeftDiv JumpCheckBox")
-                    DivLabel.Controls.Add(div1)
+                    DivLabel.Controls.Add(divButton)
 
                     ' Attributes.Add replaces an existing key, so the class set here decides the
                     ' final state, JumpCheckBox or JumpUnCheckBox, according to whether the box is
@@ -255,15 +255,15 @@ Partial Class EMR_EMRIPDynamicPageGeneration
                     ' written but hidden, and the control takes the whole row.
                     DivLabel.InnerHtml = LblName
                     DivLabel.Attributes.Add("style", "display:none")
-                    Dim div1 As New HtmlGenericControl("div")
-                    div1.Attributes.Add("class", "ck-buttonBox")
-                    Dim div3 As New HtmlGenericControl("Label")
-                    Dim div2 As New HtmlGenericControl("span")
-                    div2.InnerText = LblName
-                    div3.Controls.Add(_htmlObj)
-                    div3.Controls.Add(div2)
-                    div1.Controls.Add(div3)
-                    DivControl.Controls.Add(div1)
+                    Dim divButton As New HtmlGenericControl("div")
+                    divButton.Attributes.Add("class", "ck-buttonBox")
+                    Dim lblButton As New HtmlGenericControl("Label")
+                    Dim spanCaption As New HtmlGenericControl("span")
+                    spanCaption.InnerText = LblName
+                    lblButton.Controls.Add(_htmlObj)
+                    lblButton.Controls.Add(spanCaption)
+                    divButton.Controls.Add(lblButton)
+                    DivControl.Controls.Add(divButton)
                 Case "NEWDIV"
                     DivLabel.InnerHtml = LblName
                     DivLabel.Attributes.Add("style", "display:none")
@@ -276,7 +276,6 @@ Partial Class EMR_EMRIPDynamicPageGeneration
                     ' "chkForTextBox_txt5".
                     chtext.ID = "chkForTextBox_" & _htmlObj.ID
                     chtext.CssClass = "checktextbox"
-                    Dim datachk = _htmlObj.Attributes("data-chk")
                     ' Only the exact value "Y" in data-chk starts the box checked.
                     If _htmlObj.Attributes("data-chk") = "Y" Then
                         chtext.Checked = True
@@ -285,10 +284,10 @@ Partial Class EMR_EMRIPDynamicPageGeneration
                     End If
 
 
-                    Dim Lab1 As New Label()
-                    Lab1.Text = LblName
+                    Dim lblCaption As New Label()
+                    lblCaption.Text = LblName
                     DivLabel.Controls.Add(chtext)
-                    DivLabel.Controls.Add(Lab1)
+                    DivLabel.Controls.Add(lblCaption)
                     DivControl.Controls.Add(_htmlObj)
                 Case "DROPDOWNFREETEXT"
                     DivLabel.InnerHtml = LblName

@@ -63,14 +63,14 @@ Partial Class EMR_EMRIPDynamicPageGeneration
         Dim dtPageDetl As New DataTable
         Dim dtConsultDataList As New DataTable
         Dim dtPriorConsult As New DataTable
-        Dim emrDtology As New EMRIPDynamicPageGenerationDto
+        Dim emrDto As New EMRIPDynamicPageGenerationDto
         Dim PriorPageName As String
         'Getting Entry Type Attributes
-        emrDtology.IpNo = Request("IpNo")
-        emrDtology.PtNo = Request("PT_NO")
-        emrDtology.VisitSlNo = Request("VisitNo")
-        emrDtology.OPIP = ViewState("OPIP")
-        emrDtology.DoctorCode = Request("DoCode")
+        emrDto.IpNo = Request("IpNo")
+        emrDto.PtNo = Request("PT_NO")
+        emrDto.VisitSlNo = Request("VisitNo")
+        emrDto.OPIP = ViewState("OPIP")
+        emrDto.DoctorCode = Request("DoCode")
         dtPageDetl = objBLL.GenerateTreeForType(Request("PageType"), "")
         If dtPageDetl.Rows.Count > 0 Then
             ' A null parent form becomes an empty name, which means the page has no prior stage
@@ -81,7 +81,7 @@ Partial Class EMR_EMRIPDynamicPageGeneration
         End If
         If PriorPageName <> "" Then
             dtConsultDataList = objBLL.GenerateTreeForType(PriorPageName, "")
-            emrDtology.EdnType = PriorPageName
+            emrDto.EdnType = PriorPageName
             hdnPriorPageType.Value = PriorPageName
             If dtConsultDataList.Rows.Count > 0 Then
                 Dim actionname As String = ""
@@ -99,14 +99,14 @@ Partial Class EMR_EMRIPDynamicPageGeneration
                 'action values should be retrieved from database Control data column in Table EMR_DYNAMIC_CONTROLS for master Form Name
 
                 If actionname.Trim.Length > 0 Then
-                    emrDtology.FormAction = actionname
+                    emrDto.FormAction = actionname
                     hdnPriorPageAction.Value = actionname
                     ' Only the action "Consultation" lists saved masters. Every other action lists
                     ' saved forms.
                     If actionname = "Consultation" Then
-                        dtPriorConsult = objBLL.GetListOfSavedMaster(emrDtology)
+                        dtPriorConsult = objBLL.GetListOfSavedMaster(emrDto)
                     Else
-                        dtPriorConsult = objBLL.GetListOfSavedForms(emrDtology)
+                        dtPriorConsult = objBLL.GetListOfSavedForms(emrDto)
                     End If
 
                     ' RowSel is added before binding so the repeater can show the selection. The
@@ -167,7 +167,6 @@ Partial Class EMR_EMRIPDynamicPageGeneration
         dtpData = emrBo.GenerateTreeForType(Request("PageType"), "")
         If Not IsNothing(dtpData) Then
             For Each drToValidate In dtpData.Rows
-                objControl = New Object
                 ' Rows without a control type are not input fields and are skipped.
                 If Not IsDBNull(drToValidate.Item("EDC_CONTROLTYPE")) Then
                     emrEntries = New EMRIPDynamicPageGenerationEntry
