@@ -14,9 +14,6 @@ Imports System.Web.UI.HtmlControls
 Partial Class EMR_EMRIPDynamicPageGeneration
     Inherits System.Web.UI.Page
 
-#Region "GLOBAL DECLARARTION"
-#End Region
-
     Private Function ValidatePageLoad() As Boolean
         If Len(Request("PageType")) = 0 Then
             _genFun.RunScript(Me, "ShowError('Warning','Unable to load page. PageType not specified in request url');", False)
@@ -149,13 +146,10 @@ Partial Class EMR_EMRIPDynamicPageGeneration
             End If
 
         Catch ex As Exception
-            Dim _genFun As New GenFunction
             _genFun.AddToLogFile("Method : " + System.Reflection.MethodBase.GetCurrentMethod().Name + " , Exception: " + ex.Message + " Exception Path : " + HttpContext.Current.Request.RawUrl, ex, "", "")
         End Try
     End Sub
     Protected Sub btSave_ServerClick(sender As Object, e As EventArgs) Handles btSave.ServerClick
-
-        Dim ipDishBll As New IPDischargeBLL
 
         If ValidatePage() Then
             Dim objDto As EMRIPDynamicPageGenerationDto
@@ -209,17 +203,17 @@ Partial Class EMR_EMRIPDynamicPageGeneration
 
     Protected Sub rptrShowPrevListEntry_ItemCommand(source As Object, e As RepeaterCommandEventArgs) Handles rptrShowPrevListEntry.ItemCommand
         Try
-            Dim dtselectedLinkName As DataTable
-            dtselectedLinkName = New DataTable
-            dtselectedLinkName.Columns.Add("opnKey")
-            dtselectedLinkName.Columns.Add("IcnSlno")
-            dtselectedLinkName.Columns.Add("IcdEntDate")
-            dtselectedLinkName.Columns.Add("RowSel")
+            Dim dtSelectedData As DataTable
+            dtSelectedData = New DataTable
+            dtSelectedData.Columns.Add("opnKey")
+            dtSelectedData.Columns.Add("IcnSlno")
+            dtSelectedData.Columns.Add("IcdEntDate")
+            dtSelectedData.Columns.Add("RowSel")
             Dim drw As DataRow
             With Me.rptrShowPrevListEntry
                 Dim intI As Integer
                 For intI = 0 To rptrShowPrevListEntry.Items.Count - 1
-                    drw = dtselectedLinkName.NewRow()
+                    drw = dtSelectedData.NewRow()
 
                     drw("opnKey") = CType(.Items(intI).FindControl("hdnPrevopnKey"), HtmlInputHidden).Value
                     drw("IcnSlno") = CType(.Items(intI).FindControl("hdnPrevIcnSlno"), HtmlInputHidden).Value
@@ -229,11 +223,11 @@ Partial Class EMR_EMRIPDynamicPageGeneration
                     Else
                         drw("RowSel") = ""
                     End If
-                    dtselectedLinkName.Rows.Add(drw)
+                    dtSelectedData.Rows.Add(drw)
                 Next
             End With
 
-            Me.rptrShowPrevListEntry.DataSource = dtselectedLinkName
+            Me.rptrShowPrevListEntry.DataSource = dtSelectedData
             Me.rptrShowPrevListEntry.DataBind()
             hdnOpnKey.Value = e.CommandSource.Attributes("data-opnkey").ToString
             hdnIcnSlno.Value = e.CommandSource.Attributes("data-icdslno").ToString
@@ -245,9 +239,7 @@ Partial Class EMR_EMRIPDynamicPageGeneration
             _genFun.AddToLogFile("Method : " + System.Reflection.MethodBase.GetCurrentMethod().Name + " , Exception: " + ex.Message + " Exception Path : " + HttpContext.Current.Request.RawUrl, ex, "", "")
         End Try
     End Sub
-    Private Function GetIntakeDrainage(_defualt As String) As String
-        Dim strComments As String
-        strComments = ""
+    Private Function GetIntakeDrainage(controlData As String) As String
         Dim objBll As New IntakeOutputBLL
         Dim strtdy As String = DateTime.Now.ToString("dd/MM/yyyy hh:mm:ss tt", CultureInfo.InvariantCulture)
         Dim dtmtdy As DateTime
@@ -257,15 +249,13 @@ Partial Class EMR_EMRIPDynamicPageGeneration
 
             dtData = objBll.GetIntakeDrainageSum(Request("IpNo"), dtmtdy)
 
-            Select Case _defualt.ToUpper()
+            Select Case controlData.ToUpper()
                 Case "[*INTAKE*]"
-                    strComments = dtData.Rows(0)("INTAKE_SUM").ToString()
-                    Return strComments
+                    Return dtData.Rows(0)("INTAKE_SUM").ToString()
                 Case "[*DRAINAGE*]"
-                    strComments = dtData.Rows(0)("DRAIN_SUM").ToString()
-                    Return strComments
+                    Return dtData.Rows(0)("DRAIN_SUM").ToString()
                 Case Else
-                    Return _defualt
+                    Return controlData
             End Select
         Catch ex As Exception
             Return ""
@@ -300,17 +290,16 @@ Partial Class EMR_EMRIPDynamicPageGeneration
         Dim dt As DataTable
         Dim imgMimeType As String = ImageData.Substring(0, ImageData.IndexOf(","))
         ImageData = ImageData.Substring(ImageData.IndexOf(",") + 1)
-        Dim _genFun As New GenFunction
         Dim bytes As Byte() = Convert.FromBase64String(ImageData)
 
         Try
             Dim sNewFile As String, sFtpPath As String, sFtpPwd As String, sFtpUsname As String
-            Dim objbl As New Cylaza.Mediware.CAS.Domain.SettingsBLL
-            Dim obj As New Cylaza.Mediware.CAS.Core.HospitalSettingsDto
+            Dim settingsBll As New Cylaza.Mediware.CAS.Domain.SettingsBLL
+            Dim hospitalSettings As Cylaza.Mediware.CAS.Core.HospitalSettingsDto
 
             'Get the Ftppath ,ftp username and password of the patient's scanning folder
             Dim patientFileBll As New PatientFileBLL
-            obj = objbl.GetHospitalSettings()
+            hospitalSettings = settingsBll.GetHospitalSettings()
 
             dt = patientFileBll.GetScannedFilePath(PatientId)
             ' If FTP folder is listed under Patient file. If no, get Ftp path & Username & Password from General Hospital setting
@@ -319,15 +308,15 @@ Partial Class EMR_EMRIPDynamicPageGeneration
                 sFtpUsname = IIf(IsDBNull(dt.Rows(0)("SFC_FTPPATHUSNAME")), "", dt.Rows(0)("SFC_FTPPATHUSNAME"))
                 sFtpPwd = IIf(IsDBNull(dt.Rows(0)("SFC_FTPPATHPWD")), "", dt.Rows(0)("SFC_FTPPATHPWD"))
             Else
-                sFtpPath = obj.FtpImagePath
-                sFtpUsname = obj.FtpUserName
-                sFtpPwd = obj.FtpPassword
+                sFtpPath = hospitalSettings.FtpImagePath
+                sFtpUsname = hospitalSettings.FtpUserName
+                sFtpPwd = hospitalSettings.FtpPassword
             End If
 
             If sFtpPath = "" Then
-                sFtpPath = obj.FtpImagePath
-                sFtpUsname = obj.FtpUserName
-                sFtpPwd = obj.FtpPassword
+                sFtpPath = hospitalSettings.FtpImagePath
+                sFtpUsname = hospitalSettings.FtpUserName
+                sFtpPwd = hospitalSettings.FtpPassword
             End If
             sNewFile = "/" & PatientId & "/DynamicFormImages/" & UniqueId & "_" & DateTime.Now.ToString("yyyyMMddhhmmss") & Rnd(4000) & ".png"
 
@@ -343,7 +332,6 @@ Partial Class EMR_EMRIPDynamicPageGeneration
         Catch ex As Exception
             _genFun.AddToLogFile("Method : " + System.Reflection.MethodBase.GetCurrentMethod().Name + " , Exception: " + ex.Message + " Exception Path : " + HttpContext.Current.Request.RawUrl, ex, "", "")
             Return ""
-        Finally
         End Try
         Return ""
     End Function
@@ -352,7 +340,6 @@ Partial Class EMR_EMRIPDynamicPageGeneration
         Try
             Return "data:image/png;base64, " & Convert.ToBase64String(GetImageFromUrl(sFile))
         Catch ex As Exception
-            Dim _genFun As New GenFunction
             _genFun.AddToLogFile("Method : " + System.Reflection.MethodBase.GetCurrentMethod().Name + " , Exception: " + ex.Message + " Exception Path : " + HttpContext.Current.Request.RawUrl, ex, "", "")
         End Try
     End Function
@@ -365,12 +352,7 @@ Partial Class EMR_EMRIPDynamicPageGeneration
 
     Private Sub EditDelRights()
         Try
-            Dim objMenuBll As New Cylaza.Mediware.CAS.Domain.MenuBLL
-            Dim dtRights As DataTable = New DataTable
-            Dim dtUserRights As DataTable = New DataTable
-            Dim sb As New StringBuilder
-            Dim sUserId As String = ""
-            Dim objuserRightsDto As New UserRightsDto
+            Dim objuserRightsDto As UserRightsDto
             Dim profileBLL As UserProfileBLL = New UserProfileBLL
             Dim module_name As String = ""
 

@@ -23,10 +23,6 @@ Partial Public Class EMR_EMRIPDynamicPageGeneration
     Inherits System.Web.UI.Page
     Implements System.Web.SessionState.IRequiresSessionState
 
-#Region "GetTemplate"
-
-#End Region
-
 
 #Region "Save"
     Private Function SavePage() As EMRIPDynamicPageGenerationDto
@@ -37,16 +33,14 @@ Partial Public Class EMR_EMRIPDynamicPageGeneration
         Dim dsrPageTemplate As DataRow
         Dim nCtrlIndxNo As Integer = 1
         Dim oCtrl As Object
-        Dim sreadonlyValue As String = ""
+        Dim sTextValue As String = ""
         Try
-            dtPageTemplate = New DataTable
             oEMRIPDynamicPageGeneration = New EMRIPDynamicPageGenerationBLL
             oEMRIPDynamicPageGenerationDto = New EMRIPDynamicPageGenerationDto
 
             dtPageTemplate = oEMRIPDynamicPageGeneration.GenerateTreeForType(Request("PageType"), "")
             If Not IsNothing(dtPageTemplate) Then
                 For Each dsrPageTemplate In dtPageTemplate.Rows
-                    oCtrl = New Object
                     If Not IsDBNull(dsrPageTemplate("EDC_CONTROLTYPE")) Then
                         oEMRIPDynamicPageGenerationEntry = New EMRIPDynamicPageGenerationEntry
                         Select Case dsrPageTemplate("EDC_CONTROLTYPE")
@@ -55,10 +49,8 @@ Partial Public Class EMR_EMRIPDynamicPageGeneration
                                 oEMRIPDynamicPageGenerationEntry.IccData = oCtrl.value
                                 oEMRIPDynamicPageGenerationEntry.EdnSlno = dsrPageTemplate("EDN_SLNO").ToString.Trim
                             Case "DBLTEXTAREA"
-                                oCtrl = New Object
                                 oCtrl = Me.PlsHldrDynamicContent.FindControl(dsrPageTemplate("EDN_SLNO").ToString)
                                 oEMRIPDynamicPageGenerationEntry.IccData = oCtrl.value
-                                oCtrl = New Object
                                 oCtrl = Me.PlsHldrDynamicContent.FindControl("TextAreaFor_" + dsrPageTemplate("EDN_SLNO").ToString)
                                 oEMRIPDynamicPageGenerationEntry.IccData = oEMRIPDynamicPageGenerationEntry.IccData & ">" & oCtrl.value
                                 oEMRIPDynamicPageGenerationEntry.EdnSlno = dsrPageTemplate("EDN_SLNO").ToString.Trim
@@ -98,7 +90,6 @@ Partial Public Class EMR_EMRIPDynamicPageGeneration
                             Case "DROPDOWNFREETEXT"
                                 oCtrl = Me.PlsHldrDynamicContent.FindControl("TextAreaFor_" + dsrPageTemplate("EDN_SLNO").ToString)
                                 oEMRIPDynamicPageGenerationEntry.IccData = oCtrl.value
-                                oCtrl = New Object
                                 oCtrl = Me.PlsHldrDynamicContent.FindControl(dsrPageTemplate("EDN_SLNO").ToString)
                                 oEMRIPDynamicPageGenerationEntry.IccData = oEMRIPDynamicPageGenerationEntry.IccData & "|" & oCtrl.SelectedValue
                                 oEMRIPDynamicPageGenerationEntry.EdnSlno = dsrPageTemplate("EDN_SLNO").ToString.Trim
@@ -106,7 +97,6 @@ Partial Public Class EMR_EMRIPDynamicPageGeneration
 
                                 oCtrl = Me.PlsHldrDynamicContent.FindControl("TextBoxFor_" + dsrPageTemplate("EDN_SLNO").ToString)
                                 oEMRIPDynamicPageGenerationEntry.IccData = oCtrl.text
-                                oCtrl = New Object
                                 oCtrl = Me.PlsHldrDynamicContent.FindControl(dsrPageTemplate("EDN_SLNO").ToString)
                                 oEMRIPDynamicPageGenerationEntry.IccData = oEMRIPDynamicPageGenerationEntry.IccData & "|" & oCtrl.SelectedValue
                                 oEMRIPDynamicPageGenerationEntry.EdnSlno = dsrPageTemplate("EDN_SLNO").ToString.Trim
@@ -135,12 +125,12 @@ Partial Public Class EMR_EMRIPDynamicPageGeneration
                                 End If
 
                             Case "CHECKTEXTBOX"
-                                sreadonlyValue = ""
+                                sTextValue = ""
 
                                 oCtrl = Me.PlsHldrDynamicContent.FindControl(dsrPageTemplate("EDN_SLNO").ToString)
                                 Dim oCtrlNew As Object = Me.PlsHldrDynamicContent.FindControl("chkForTextBox_" + dsrPageTemplate("EDN_SLNO").ToString)
                                 If Not String.IsNullOrEmpty(oCtrl.value) Then
-                                    sreadonlyValue = oCtrl.value
+                                    sTextValue = oCtrl.value
                                 End If
                                 Dim sCheckBoxvalue As String
                                 If oCtrlNew.Checked Then
@@ -148,7 +138,7 @@ Partial Public Class EMR_EMRIPDynamicPageGeneration
                                 Else
                                     sCheckBoxvalue = "N"
                                 End If
-                                oEMRIPDynamicPageGenerationEntry.IccData = sCheckBoxvalue + "|" & sreadonlyValue
+                                oEMRIPDynamicPageGenerationEntry.IccData = sCheckBoxvalue + "|" & sTextValue
                                 oEMRIPDynamicPageGenerationEntry.EdnSlno = dsrPageTemplate("EDN_SLNO").ToString.Trim
 
                             Case "CHECKBOXLIST"
@@ -179,11 +169,11 @@ Partial Public Class EMR_EMRIPDynamicPageGeneration
                                 Dim sHdnId As String = "hdnImgEditor" + dsrPageTemplate("EDN_SLNO").ToString
                                 Dim hdnCtrl As HiddenField
                                 hdnCtrl = CType(Me.PlsHldrDynamicContent.FindControl(sHdnId), HiddenField)
-                                Dim ctrlId As HtmlImage
-                                ctrlId = CType(Me.PlsHldrDynamicContent.FindControl(dsrPageTemplate("EDN_SLNO").ToString), HtmlImage)
+                                Dim imgCtrl As HtmlImage
+                                imgCtrl = CType(Me.PlsHldrDynamicContent.FindControl(dsrPageTemplate("EDN_SLNO").ToString), HtmlImage)
 
                                 Dim sImgId As String
-                                sImgId = SaveImage(Request("Pt_No"), hdnCtrl.Value, ctrlId.Src, dsrPageTemplate("EDN_TYPE") & "_" & dsrPageTemplate("EDN_SLNO") & "_")
+                                sImgId = SaveImage(Request("Pt_No"), hdnCtrl.Value, imgCtrl.Src, dsrPageTemplate("EDN_TYPE") & "_" & dsrPageTemplate("EDN_SLNO") & "_")
                                 If sImgId <> "" Then
                                     oEMRIPDynamicPageGenerationEntry.IccData = sImgId
                                 Else
@@ -222,7 +212,7 @@ Partial Public Class EMR_EMRIPDynamicPageGeneration
                     oEMRIPDynamicPageGenerationDto.VisitSlNo = Request("VisitNo")
                     If ViewState("PageAction") = "Consultation" Then
                         Dim oOpConsultBLL As New OpConsultBLL
-                        Dim rdt As DataTable = New DataTable
+                        Dim rdt As DataTable
 
                         oOpConsultBLL.UpdateRsltReadyStatus(Request("VisitNo"), hdnDocCode.Value)
                         rdt = oOpConsultBLL.GetReconsultstatus(Request("VisitNo"), Request("DoCode"))
@@ -286,7 +276,6 @@ Partial Public Class EMR_EMRIPDynamicPageGeneration
         Dim dsFormSaved As DataTable
         Dim oEMRIPDynamicPageGenerationDto As EMRIPDynamicPageGenerationDto
         Dim oEMRIPDynamicPageGeneration As New EMRIPDynamicPageGenerationBLL
-        dsFormSaved = New DataTable
         oEMRIPDynamicPageGenerationDto = New EMRIPDynamicPageGenerationDto
 
         oEMRIPDynamicPageGenerationDto.IpNo = Request("IpNo")
@@ -319,11 +308,8 @@ Partial Public Class EMR_EMRIPDynamicPageGeneration
 
 #Region "Fill Log table"
     Private Sub FillLogList(ByVal OpnKey As String, ByVal IcnSlno As String)
-        Dim dsFormSaved As DataTable
-
         Dim oEMRIPDynamicPageGeneration As New EMRIPDynamicPageGenerationBLL
         Dim oEMRIPDynamicPageGenerationDto As New EMRIPDynamicPageGenerationDto
-        dsFormSaved = New DataTable
 
         oEMRIPDynamicPageGenerationDto.IpNo = Request("IpNo")
         oEMRIPDynamicPageGenerationDto.EdnType = Request("PageType")
@@ -360,10 +346,8 @@ Partial Public Class EMR_EMRIPDynamicPageGeneration
         Try
             Dim dsPageTemplate As DataTable
             Dim oEMRIPDynamicPageGeneration As EMRIPDynamicPageGenerationBLL = New EMRIPDynamicPageGenerationBLL
-            dsPageTemplate = New DataTable
             dsPageTemplate = oEMRIPDynamicPageGeneration.GenerateTreeForType(Request("PageType"), "")
-            Dim drPageTemplate() As DataRow = dsPageTemplate.Select(" EDN_TEMPLATESLNO is not null",
-                                                                    TryCast("", System.String))
+            Dim drPageTemplate() As DataRow = dsPageTemplate.Select(" EDN_TEMPLATESLNO is not null", "")
             If drPageTemplate.Count > 0 Then
                 btnFillTemplate.Visible = True
             Else

@@ -22,9 +22,6 @@ Namespace Cylaza.Mediware.CAS.Domain
 
     End Class
 
-    Public Class MenuBLL
-    End Class
-
     Public Class PatientBLL
 
         ''' <summary>The patient with the admission (sIpNo) or the OP visit (sVisitNo) and the doctor asked for.</summary>
