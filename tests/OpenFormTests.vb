@@ -1,6 +1,6 @@
 Imports Xunit
 
-''' <summary>Jobs 1-3: opening the form, the URL checks and the session check.</summary>
+''' <summary>Opening the form, the URL checks and the session check.</summary>
 Public Class OpenFormTests
 
     <Fact>

@@ -1,6 +1,6 @@
 Imports Xunit
 
-''' <summary>Jobs 8-11: Prior Page Data, Fill Up and the page methods LoadPreviousData and LoadDyndata.</summary>
+''' <summary>Prior Page Data, Fill Up and the page methods LoadPreviousData and LoadDyndata.</summary>
 Public Class PriorAndPageMethodTests
 
     Private Shared Sub SaveAdmissionNotes(b As Browser, ipNo As String, ParamArray illnesses() As String)

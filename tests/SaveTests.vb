@@ -1,6 +1,6 @@
 Imports Xunit
 
-''' <summary>Jobs 4-7: Save, New, Preceding Data and the Log.</summary>
+''' <summary>Save, New, Preceding Data and the Log.</summary>
 Public Class SaveTests
     ' A 1x1 PNG, as the page's script puts a drawn image into the hidden field before Save.
     Private Const Png As String = "iVBORw0KGgoAAAANSUhEUgAAAAEAAAABCAYAAAAfFcSJAAAADUlEQVR42mP8z8BQDwAEhQGAhKmMIQAAAABJRU5ErkJggg=="
